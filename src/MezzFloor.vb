@@ -332,7 +332,7 @@ Public MustInherit Class MezzFloor
             JointProperties.Add(J4_TIE_TYPE, "Standard", _
                                   ePersistency.Persistent, RULE_FIRST_VERSION)
 
-            JointProperties.Add(J4_TIE_LENGTH_TYPE, "Standard", _
+            JointProperties.Add(J4_TIE_LENGTH_TYPE, "Standard Length", _
                                   ePersistency.Persistent, RULE_FIRST_VERSION)
 
             JointProperties.Add(J4_ODD_TIE_POSITION, "None", _
