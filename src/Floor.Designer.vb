@@ -81,6 +81,7 @@ Partial Class Floor
         Me.VerticalOffsetTypeList.Location = New System.Drawing.Point(7, 155)
         Me.VerticalOffsetTypeList.Name = "VerticalOffsetTypeList"
         Me.VerticalOffsetTypeList.OcxState = CType(resources.GetObject("VerticalOffsetTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.VerticalOffsetTypeList.tableName = "UK_CMB_VerticalOffsetType_Mezz"
         Me.VerticalOffsetTypeList.Size = New System.Drawing.Size(297, 17)
         Me.VerticalOffsetTypeList.TabIndex = 3
         '

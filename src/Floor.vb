@@ -170,6 +170,12 @@ Public Class Floor
           Me.FirstBeamOrientationCheck.Value = False
         End If
 
+        If (Me.m_ThisRule("SOFromOtherEnd").Value = 1) Then
+          Me.SOFromOtherEndCheck.Value = True
+        Else
+          Me.SOFromOtherEndCheck.Value = False
+        End If
+
         ' UpdateDisplay sets m_Initialize back to False itself, so nothing after this call is
         ' guarded.
         Me.UpdateDisplay()

@@ -46,6 +46,7 @@ Partial Class TieSetOut
         Me.TiePositionsList.Location = New System.Drawing.Point(7, 10)
         Me.TiePositionsList.Name = "TiePositionsList"
         Me.TiePositionsList.OcxState = CType(resources.GetObject("TiePositionsList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TiePositionsList.tableName = "UK_CMB_TiePositions_Mezz"
         Me.TiePositionsList.Size = New System.Drawing.Size(297, 21)
         Me.TiePositionsList.TabIndex = 2
         '

@@ -65,6 +65,7 @@ Partial Class TieType
         Me.ThreadedRodLenTypeList.Location = New System.Drawing.Point(7, 55)
         Me.ThreadedRodLenTypeList.Name = "ThreadedRodLenTypeList"
         Me.ThreadedRodLenTypeList.OcxState = CType(resources.GetObject("ThreadedRodLenTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.ThreadedRodLenTypeList.tableName = "UK_CMB_ThreadedRodLenType_Mezz"
         Me.ThreadedRodLenTypeList.Size = New System.Drawing.Size(297, 21)
         Me.ThreadedRodLenTypeList.TabIndex = 4
         '
@@ -89,6 +90,7 @@ Partial Class TieType
         Me.OddTiePositionList.Location = New System.Drawing.Point(7, 130)
         Me.OddTiePositionList.Name = "OddTiePositionList"
         Me.OddTiePositionList.OcxState = CType(resources.GetObject("OddTiePositionList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.OddTiePositionList.tableName = "UK_CMB_OddTiePosition_Mezz"
         Me.OddTiePositionList.Size = New System.Drawing.Size(297, 21)
         Me.OddTiePositionList.TabIndex = 7
         '
@@ -105,6 +107,7 @@ Partial Class TieType
         Me.PlacementOfOddTieList.Location = New System.Drawing.Point(7, 180)
         Me.PlacementOfOddTieList.Name = "PlacementOfOddTieList"
         Me.PlacementOfOddTieList.OcxState = CType(resources.GetObject("PlacementOfOddTieList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.PlacementOfOddTieList.tableName = "UK_CMB_PlacementOfOddTie_Mezz"
         Me.PlacementOfOddTieList.Size = New System.Drawing.Size(297, 21)
         Me.PlacementOfOddTieList.TabIndex = 10
         '
