@@ -161,6 +161,7 @@ Public Class TieType
                 Dim keyMezz3 As Object = UkMezzTable3.Search()
 
                 If (keyMezz3 > 0) Then
+                    UkMezzTable3.SetCurrentKey(keyMezz3)
                     ' Odd tie settings apply only when an odd tie exists or the first beam
                     ' orientation is nonzero.
                     If (m_ThisRule.Item("OddTieExists").Value <> 0 Or m_ThisRule.Item("FirstBeamOrientation").Value <> 0) Then

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports AstSTEELAUTOMATIONLib
 Imports Mezzanine_Floor
 
@@ -16,6 +17,20 @@ Friend Module Floors
         If setup IsNot Nothing Then setup(rule)
         rule.CreateObjects()
         Return joint
+    End Function
+
+    ''' <summary>The property sheet of a built floor, its pages shown as in the example's window.</summary>
+    Function Sheet(ByVal rule As MezzFloor, Optional ByVal corners As String = "0,0,0|6000,4000,0", _
+                   Optional ByVal setup As Action(Of MezzFloor) = Nothing) As RulePageArray
+        Build(rule, corners, setup)
+        Dim pages As New RulePageArray()
+        rule.GetUserPages(pages, New PropertySheetData())
+        pages.Pages.ForEach(Sub(p) p.Show())
+        Return pages
+    End Function
+
+    Function Find(Of T As Control)(ByVal page As Form, ByVal name As String) As T
+        Return CType(page.Controls.Find(name, True)(0), T)
     End Function
 
     Function Beams(ByVal joint As IJoint) As List(Of StraightBeam)
