@@ -5,7 +5,6 @@ Imports AstSTEELAUTOMATIONLib
 Imports DSCGEOMCOMLib
 Imports DSCODBCCOMLib
 Imports Mono.Data.Sqlite
-Imports System.ComponentModel
 Imports System.Data.Common
 Imports System.IO
 
@@ -200,7 +199,7 @@ Namespace ASBaseLibrary
 
     Public NotInheritable Class ConstructionHelpers
         Public Shared Function ConstructRole(ByVal name As String, ByVal classType As eClassType, ByVal flag As Boolean) As Role
-            Return New Role(name, classType)
+            Return New Role(name)
         End Function
     End Class
 

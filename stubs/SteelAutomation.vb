@@ -51,12 +51,10 @@ Namespace AstSTEELAUTOMATIONLib
 
     Public Class Role
         Public ReadOnly Name As String
-        Public ReadOnly ClassType As eClassType
         Private ReadOnly m_Attributes As New Dictionary(Of Integer, Object)
 
-        Friend Sub New(ByVal name As String, ByVal classType As eClassType)
+        Friend Sub New(ByVal name As String)
             Me.Name = name
-            Me.ClassType = classType
         End Sub
 
         Public Property Attribute(ByVal index As Integer) As Object
@@ -113,7 +111,6 @@ Namespace AstSTEELAUTOMATIONLib
         Public ReadOnly Role As Role
         Public ReadOnly StartPoint As Point3d = New Point3dClass
         Public ReadOnly EndPoint As Point3d = New Point3dClass
-        Public ReadOnly CS As CS3d = New CS3dClass
         Public BeamOffsetX As Double
         Public Material, Coating As String
         Public StructuralMember As eStructuralMember
@@ -124,7 +121,6 @@ Namespace AstSTEELAUTOMATIONLib
                        ByVal startPt As Point3d, ByVal endPt As Point3d, ByVal cs As CS3d)
             SectionClass = cls : Me.Section = section : Me.Role = role
             StartPoint.setFrom(startPt) : EndPoint.setFrom(endPt)
-            Me.CS.Origin = cs.Origin : Me.CS.XAxis = cs.XAxis : Me.CS.YAxis = cs.YAxis : Me.CS.ZAxis = cs.ZAxis
         End Sub
 
         Public Sub SetBeamRefAxis(ByVal axis As eProfRefAxis)
