@@ -3,7 +3,6 @@
 ' which is one public method a control (typing, ticking or picking in the window calls it);
 ' ProfileChanged also fires when CurrentClass or CurrentSection is set.
 Imports ASBaseLibrary
-Imports Mono.Data.Sqlite
 Imports System.ComponentModel
 Imports System.Globalization
 
@@ -21,23 +20,6 @@ Namespace AxASTCONTROLSLib
         Public Overridable Sub EndInit() Implements ISupportInitialize.EndInit
             Caption.Text = Name
         End Sub
-
-        Protected Shared Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As List(Of Object())
-            Dim result As New List(Of Object())
-            Using cmd As New SqliteCommand(sql, CType(RulesDbAccess.Connection, SqliteConnection))
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Using reader As SqliteDataReader = cmd.ExecuteReader()
-                    While reader.Read()
-                        Dim row(reader.FieldCount - 1) As Object
-                        reader.GetValues(row)
-                        result.Add(row)
-                    End While
-                End Using
-            End Using
-            Return result
-        End Function
     End Class
 
     Public Class AxAstUnitControl
@@ -142,7 +124,7 @@ Namespace AxASTCONTROLSLib
                 m_TableName = value
                 m_Keys.Clear()
                 List.Items.Clear()
-                For Each row As Object() In Rows("SELECT * FROM """ & value.Substring(value.IndexOf("."c) + 1) & """")
+                For Each row As Object() In RulesDbAccess.Rows("SELECT * FROM """ & GeneralHelpers.RemoveAstorRulesDSN(value) & """")
                     m_Keys.Add(CStr(row(0)))
                     List.Items.Add(CStr(row(1)))
                 Next
@@ -194,7 +176,7 @@ Namespace AxASTCONTROLSLib
             m_Class = sectionClass
             Classes.SelectedItem = sectionClass
             Sections.Items.Clear()
-            For Each row As Object() In Rows("SELECT Section FROM Profiles WHERE Class = @p0", sectionClass)
+            For Each row As Object() In RulesDbAccess.Rows("SELECT Section FROM Profiles WHERE Class = @p0", sectionClass)
                 Sections.Items.Add(row(0))
             Next
             Sections.Text = m_Section

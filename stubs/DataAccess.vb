@@ -16,13 +16,9 @@ Namespace DSCODBCCOMLib
         Private ReadOnly m_Criteria As New SortedDictionary(Of Integer, Object)
         Private m_Key As Object = -1
 
-        Private Shared Function Command(ByVal sql As String) As SqliteCommand
-            Return New SqliteCommand(sql, CType(RulesDbAccess.Connection, SqliteConnection))
-        End Function
-
         ''' <summary>Takes "AstorRules.Table" or "Table", and clears the criteria.</summary>
         Public Sub SetCurrent(ByVal tableName As String)
-            m_Table = tableName.Substring(tableName.IndexOf("."c) + 1)
+            m_Table = GeneralHelpers.RemoveAstorRulesDSN(tableName)
             m_Criteria.Clear()
         End Sub
 
@@ -33,22 +29,15 @@ Namespace DSCODBCCOMLib
 
         ''' <summary>The key of the first row that matches every criterion, or -1.</summary>
         Public Function Search() As Object
-            Dim names As New List(Of String)
-            Using cmd As SqliteCommand = Command("SELECT * FROM """ & m_Table & """ LIMIT 0"), reader As DbDataReader = cmd.ExecuteReader()
-                For i As Integer = 0 To reader.FieldCount - 1
-                    names.Add(reader.GetName(i))
-                Next
-            End Using
-            Using cmd As SqliteCommand = Command("")
-                Dim where As String = "1 = 1"
-                For Each c As KeyValuePair(Of Integer, Object) In m_Criteria
-                    where &= " AND """ & names(c.Key) & """ = @p" & c.Key
-                    cmd.Parameters.AddWithValue("@p" & c.Key, c.Value)
-                Next
-                cmd.CommandText = "SELECT rowid FROM """ & m_Table & """ WHERE " & where & " ORDER BY rowid LIMIT 1"
-                Dim key As Object = cmd.ExecuteScalar()
-                Return If(key Is Nothing, CObj(-1), CLng(key))
-            End Using
+            Dim columns As List(Of Object()) = RulesDbAccess.Rows("SELECT name FROM pragma_table_info(@p0) ORDER BY cid", m_Table)
+            Dim where As String = "1 = 1"
+            Dim values As New List(Of Object)
+            For Each c As KeyValuePair(Of Integer, Object) In m_Criteria
+                where &= " AND """ & CStr(columns(c.Key)(0)) & """ = @p" & values.Count
+                values.Add(c.Value)
+            Next
+            Dim keys As List(Of Object()) = RulesDbAccess.Rows("SELECT rowid FROM """ & m_Table & """ WHERE " & where & " ORDER BY rowid LIMIT 1", values.ToArray())
+            Return If(keys.Count = 0, CObj(-1), CLng(keys(0)(0)))
         End Function
 
         Public Sub SetCurrentKey(ByVal key As Object)
@@ -57,13 +46,9 @@ Namespace DSCODBCCOMLib
 
         ''' <summary>The value of a column, by position, in the current row.</summary>
         Public Function GetAt(ByVal column As Integer) As Object
-            Using cmd As SqliteCommand = Command("SELECT * FROM """ & m_Table & """ WHERE rowid = @key")
-                cmd.Parameters.AddWithValue("@key", m_Key)
-                Using reader As DbDataReader = cmd.ExecuteReader()
-                    If Not reader.Read() Then Throw New InvalidOperationException("No current row in " & m_Table & ".")
-                    Return reader.GetValue(column)
-                End Using
-            End Using
+            Dim rows As List(Of Object()) = RulesDbAccess.Rows("SELECT * FROM """ & m_Table & """ WHERE rowid = @p0", m_Key)
+            If rows.Count = 0 Then Throw New InvalidOperationException("No current row in " & m_Table & ".")
+            Return rows(0)(column)
         End Function
     End Class
 
@@ -80,16 +65,10 @@ Namespace DSCPROFILESACCESSCOMLib
         Private m_Height, m_Width As Double
 
         Public Sub createProfType(ByVal sectionClass As String, ByVal section As String)
-            Using cmd As New SqliteCommand("SELECT Height, Width FROM Profiles WHERE Class = @cls AND Section = @sec", _
-                                           CType(RulesDbAccess.Connection, SqliteConnection))
-                cmd.Parameters.AddWithValue("@cls", sectionClass)
-                cmd.Parameters.AddWithValue("@sec", section)
-                Using reader As DbDataReader = cmd.ExecuteReader()
-                    If Not reader.Read() Then Throw New ArgumentException("The section library has no " & sectionClass & " " & section & ".")
-                    m_Height = reader.GetDouble(0)
-                    m_Width = reader.GetDouble(1)
-                End Using
-            End Using
+            Dim rows As List(Of Object()) = RulesDbAccess.Rows("SELECT Height, Width FROM Profiles WHERE Class = @p0 AND Section = @p1", sectionClass, section)
+            If rows.Count = 0 Then Throw New ArgumentException("The section library has no " & sectionClass & " " & section & ".")
+            m_Height = CDbl(rows(0)(0))
+            m_Width = CDbl(rows(0)(1))
         End Sub
 
         ''' <summary>1 is the section height, 2 the flange width.</summary>

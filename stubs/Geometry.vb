@@ -102,7 +102,7 @@ Namespace DSCGEOMCOMLib
         Friend m(2, 3) As Double
 
         ''' <summary>The matrix times (v, w): w = 1 for a point, 0 for a vector.</summary>
-        Friend Function Apply(ByVal v As Object, ByVal w As Double) As Vector3d
+        Friend Function Apply(ByVal v As Vector3d, ByVal w As Double) As Vector3d
             Dim r(2) As Double
             For i As Integer = 0 To 2
                 r(i) = m(i, 0) * v.x + m(i, 1) * v.y + m(i, 2) * v.z + m(i, 3) * w

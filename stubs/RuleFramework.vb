@@ -231,14 +231,16 @@ Namespace ASBaseLibrary
             Return If(tableName.StartsWith(DSN), tableName, DSN & tableName)
         End Function
 
+        ''' <summary>The table name without its "AstorRules." prefix, if it has one.</summary>
+        Friend Shared Function RemoveAstorRulesDSN(ByVal tableName As String) As String
+            Return If(tableName.StartsWith(DSN), tableName.Substring(DSN.Length), tableName)
+        End Function
+
         Public NotInheritable Class DatabaseUtilities
             ''' <summary>The text of a message id from the rules database's string table.</summary>
             Public Shared Function GetUPSString(ByVal id As Integer) As String
-                Using cmd As New SqliteCommand("SELECT Text FROM UPSStrings WHERE ID = @id", CType(RulesDbAccess.Connection, SqliteConnection))
-                    cmd.Parameters.AddWithValue("@id", id)
-                    Dim text As Object = cmd.ExecuteScalar()
-                    Return If(text Is Nothing, "#" & id, CStr(text))
-                End Using
+                Dim rows As List(Of Object()) = RulesDbAccess.Rows("SELECT Text FROM UPSStrings WHERE ID = @p0", id)
+                Return If(rows.Count = 0, "#" & id, CStr(rows(0)(0)))
             End Function
         End Class
     End Class
@@ -266,6 +268,24 @@ Namespace ASBaseLibrary
                 Return s_Connection
             End Get
         End Property
+
+        ''' <summary>The rows of a query whose values are bound to @p0, @p1, ...</summary>
+        Friend Shared Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As List(Of Object())
+            Dim result As New List(Of Object())
+            Using cmd As New SqliteCommand(sql, CType(Connection, SqliteConnection))
+                For i As Integer = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                Using reader As SqliteDataReader = cmd.ExecuteReader()
+                    While reader.Read()
+                        Dim row(reader.FieldCount - 1) As Object
+                        reader.GetValues(row)
+                        result.Add(row)
+                    End While
+                End Using
+            End Using
+            Return result
+        End Function
     End Class
 
 End Namespace
