@@ -1089,7 +1089,7 @@ Public MustInherit Class MezzFloor
         If (Me.JointProperties(MezzFloor.J1_FIRSTFLOOR_BEAM_ORIENTATION).Value = 1) Then
 
             iCenters = CType(JointProperties(MezzFloor.J2_START_GAP).Value + _
-                                         (JointProperties(JO_CENTER_BETWEEN_PAIRS_OVER).Value * 0.5), Double)
+                                         (JointProperties(MezzFloor.J2_START_CENTRES).Value * 0.5), Double)
 
         Else
 
@@ -1273,7 +1273,7 @@ Public MustInherit Class MezzFloor
         'First tie position
         'CALCULATE LENGTH FOR THIS PAIR OF TIES
         If Me.JointProperties(MezzFloor.J1_FIRSTFLOOR_BEAM_ORIENTATION).Value() = 1 Then
-            CalcTieLength(CType(Me.JointProperties(MezzFloor.JO_CENTER_BETWEEN_PAIRS_OVER).Value, Double), True, True)
+            CalcTieLength(CType(Me.JointProperties(MezzFloor.J2_START_CENTRES).Value, Double), True, True)
             Dim vectorOffset As Vector3d = New Vector3dClass
 
             Dim DoubleBeamCounter As Integer = 0
@@ -1321,7 +1321,7 @@ Public MustInherit Class MezzFloor
             JointProperties(MezzFloor.JO_CREATE_TIES_OVER).Value = Me.JointProperties(MezzFloor.J4_CREATE_TIES).Value()
 
             'Calculate center Beam pair
-            iCenters = CType((JointProperties(MezzFloor.JO_CENTER_BETWEEN_PAIRS_OVER).Value + _
+            iCenters = CType((JointProperties(MezzFloor.J2_START_CENTRES).Value + _
                     JointProperties(MezzFloor.J2_CENTERS_OF_PAIRS).Value) * 0.5, Double)
 
 

@@ -99,6 +99,16 @@ Public Class BuildTests
         ' The odd first beam gets its holes, but no tie while the odd tie position is None.
         Assert.Same(laid(0), Holes(joint)(0).Beam)
         Assert.DoesNotContain(Ties(joint), Function(t) Math.Min(t.StartPoint.x, t.EndPoint.x) < 50)
+        ' Every tie sits midway between its pair: the beams at 550 and 1150 are tied about 850.
+        Assert.Contains(Ties(joint), Function(t) (t.StartPoint.x + t.EndPoint.x) / 2 = 850.0)
+        ' An Offset odd tie spans the start centres: midway between 50 and 550, on the 500 rod.
+        Dim odd As StraightBeam = Ties(Build(New MezzFloorDirectFix(), setup:=Sub(r)
+                                                                                 r("FirstBeamOrientation").Value = 1
+                                                                                 r("TiePositions").Value = "MidSpan"
+                                                                                 r("OddTiePosition").Value = "Offset"
+                                                                             End Sub))(0)
+        Assert.Equal(300.0, (odd.StartPoint.x + odd.EndPoint.x) / 2)
+        Assert.Equal(500.0, Length(odd))
     End Sub
 
     <Fact>
