@@ -4,11 +4,13 @@ CREATE TABLE UK_SPT_MezzanineFloor (SectionName TEXT, Description TEXT, TypeName
     InsetCleatOffset REAL, LegGaugeLine INTEGER, InsetExtraOffset REAL, BeamOffsetFactor REAL);
 INSERT INTO UK_SPT_MezzanineFloor VALUES ('AYR C16032', 'C section 160 x 1.6', 'AYR C', 1.6, 'AYR', 0, 2, 100, 50, 40, 1, 0, 0.5);
 INSERT INTO UK_SPT_MezzanineFloor VALUES ('GEN Z20020', 'Z section 200 x 2.0', 'GEN Z', 2.0, 'GEN', 20, 1, 0, 75, 45, 0, 5, 15);
+INSERT INTO UK_SPT_MezzanineFloor VALUES ('GEN Z25025', 'Z section 250 x 2.5', 'GEN Z', 2.5, 'OTHER', 0, 2, 100, 75, 45, 0, 5, 15);
 
 CREATE TABLE UK_SPT_MezzFloorStandards_New (ID INTEGER, Standard TEXT, TiePosition TEXT, TieClass TEXT, TieSection TEXT,
     Manufacturer TEXT, TieProjection REAL, HoleDiameter REAL, HoleShape TEXT, OddTieTopHoles INTEGER, RodLengths TEXT);
 INSERT INTO UK_SPT_MezzFloorStandards_New VALUES (1, 'AYR', 'Bottom', 'Round bar', 'M12', 'AYR', 25, 14, 'Round', 0, '300,400,500,600,700,800,900,1000');
 INSERT INTO UK_SPT_MezzFloorStandards_New VALUES (2, 'GEN', 'Top', 'Round bar', 'M12', 'None', 30, 18, 'Square', 1, '');
+INSERT INTO UK_SPT_MezzFloorStandards_New VALUES (3, 'OTHER', 'Bottom', 'Round bar', 'M10', 'OTHER', 20, 12, 'Round', 0, '350,450,550,650,750,850,950');
 
 CREATE TABLE UK_CMB_AntiSagRodType_Mezz (ID INTEGER, Description TEXT, TypeNameText TEXT, SectionName TEXT,
     ManufacturerStd TEXT, "Rod Type" TEXT);

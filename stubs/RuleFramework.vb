@@ -189,10 +189,17 @@ Namespace ASBaseLibrary
         Public ReadOnly InvalidInputIndicator As New ErrorProvider
         Public Overridable Property CurrentRule As ASRuleBase
 
+        Public Sub New()
+            AutoScale = False
+        End Sub
+
         Public Overridable Sub UpdateDisplay()
         End Sub
 
-        ''' <summary>The host scales its ActiveX controls here; the stand-in controls scale as forms do.</summary>
+        ''' <summary>
+        ''' The host scales its ActiveX controls here. The stand-in pages keep their designed size
+        ''' (AutoScale is off): Mono's scaling would hide the error icons set before a page shows.
+        ''' </summary>
         Public Sub ScaleAxHostControls()
         End Sub
     End Class

@@ -161,6 +161,19 @@ Public Class PageTests
     End Sub
 
     <Fact>
+    Public Sub ATieTypeTheNewStandardLacksIsBlankedAndFlaggedAndBuildsNoTies()
+        Dim rule As New MezzFloorDirectFix()
+        Dim pages As RulePageArray = Sheet(rule, setup:=Sub(r)
+                                                            r("TiePositions").Value = "MidSpan"
+                                                            r("TieType").Value = "Strut"
+                                                        End Sub)
+        Find(Of AxAstComboProfile)(pages.Pages(FLOOR_PAGE), "BeamProfileList").PickSection("GEN Z", "GEN Z25025")
+        Assert.Equal("", Find(Of ComboBox)(pages.Pages(TIE_TYPE_PAGE), "TieTypeList").Text)
+        Assert.Equal(Text(83245), ErrorOf(pages.Pages(TIE_TYPE_PAGE), "TieTypeList"))
+        Assert.Empty(Ties(rule.Joint))
+    End Sub
+
+    <Fact>
     Public Sub TopHolesAreFlaggedWhereTheStandardForbidsThem()
         Dim tieType As Form = TiedSheet().Pages(TIE_TYPE_PAGE)
         Find(Of AxAstComboTableControl)(tieType, "OddTiePositionList").Pick("TopHoles")
