@@ -1277,6 +1277,7 @@ Public MustInherit Class MezzFloor
             Dim vectorOffset As Vector3d = New Vector3dClass
 
             Dim DoubleBeamCounter As Integer = 0
+            Dim CreateTiesBeforeOddTie As Object = JointProperties(MezzFloor.JO_CREATE_TIES_OVER).Value
             Select Case JointProperties(MezzFloor.J4_ODD_TIE_POSITION).Value
                 Case "Offset"
                     'Calculate and add offset in case of offset
@@ -1316,9 +1317,9 @@ Public MustInherit Class MezzFloor
             'CREATE TIES FOR USE IN CALC TIE POSITION PAIR 1 (Distances > First Floor Beam)
             CreateTiesForOnePair(SecondPoint, DoubleBeamCounter, True)
 
-            ' This resets to the user's CreateTies value before the remaining pairs, so the odd
+            ' This restores the value from before the odd tie for the remaining pairs, so the odd
             ' tie's suppression does not carry over.
-            JointProperties(MezzFloor.JO_CREATE_TIES_OVER).Value = Me.JointProperties(MezzFloor.J4_CREATE_TIES).Value()
+            JointProperties(MezzFloor.JO_CREATE_TIES_OVER).Value = CreateTiesBeforeOddTie
 
             'Calculate center Beam pair
             iCenters = CType((JointProperties(MezzFloor.J2_START_CENTRES).Value + _

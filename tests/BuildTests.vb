@@ -176,12 +176,14 @@ Public Class BuildTests
         Assert.Equal(80.0, pattern.Origin.z, 6)
         Assert.Equal(30.0, Ties(round)(0).StartPoint.z, 6)
 
+        ' Not even with a reversed first beam, whose odd tie resets the tie switch for the pairs after it.
         Dim square As IJoint = Build(New MezzFloorDirectFix(), setup:=Sub(r)
+                                                                         r("FirstBeamOrientation").Value = 1
                                                                          r("TiePositions").Value = "MidSpan"
                                                                          r("BeamProfile").Value = "GEN Z20020"
                                                                      End Sub)
         Assert.Empty(Ties(square))
-        Assert.Equal(11, Holes(square).Count)
+        Assert.Equal(12, Holes(square).Count)
         Assert.All(Holes(square), Sub(h) Assert.Equal({eHoleType.kRectangularHole, 18.0}, New Object() {h.HoleType, h.Diameter}))
     End Sub
 
