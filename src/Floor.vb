@@ -184,8 +184,8 @@ Public Class Floor
 
       Catch ex As Exception
 
-        ' If loading fails, m_Initialize stays True and profile changes are not saved until
-        ' UpdateDisplay runs.
+        ' If loading fails, m_Initialize is cleared so later profile changes are still saved.
+        Me.m_Initialize = False
         Me.m_ThisRule.Joint.DisplayStringMessage(ex.Message, False)
 
       End Try

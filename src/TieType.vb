@@ -271,6 +271,7 @@ Public Class TieType
             m_Initialize = False
 
         Catch ex As Exception
+            m_Initialize = False
             m_ThisRule.Joint.DisplayStringMessage(ex.Message, False)
         End Try
     End Sub
