@@ -77,7 +77,7 @@ Public MustInherit Class MezzFloor
     Friend Const J4_ODD_TIE_POSITION As String = "OddTiePosition"
     Friend Const J4_ODD_BEAM_TIE_OFFSET As String = "SingleBeamTieOffset"
     Friend Const J4_ODD_TIE_PLACEMENT As String = "PlacementOfOddTie"
-    Friend Const J3_ADJUST_EQUQL_CLEAT_HOLES As String = "AdjEqCleatHoles"
+    Friend Const J3_ADJUST_EQUAL_CLEAT_HOLES As String = "AdjEqCleatHoles"
     Friend Const J4_CREATE_TIES As String = "CreateTies"
     Friend Const J4_TIE_USER_LENGTH As String = "TieUserLen"
     Friend Const J4_TIE_USER_PROJECTION As String = "TieUserProj"
@@ -205,7 +205,7 @@ Public MustInherit Class MezzFloor
                                         RULE_FIRST_VERSION, _
                                         New NonNegativeValidation())
 
-                    JointProperties.Add(J3_ADJUST_EQUQL_CLEAT_HOLES, 1, _
+                    JointProperties.Add(J3_ADJUST_EQUAL_CLEAT_HOLES, 1, _
                                        ePersistency.Persistent, _
                                        RULE_FIRST_VERSION, Nothing, True, False)
 
@@ -225,7 +225,7 @@ Public MustInherit Class MezzFloor
                                         RULE_FIRST_VERSION, _
                                         New NonNegativeValidation())
 
-                    JointProperties.Add(J3_ADJUST_EQUQL_CLEAT_HOLES, 1, _
+                    JointProperties.Add(J3_ADJUST_EQUAL_CLEAT_HOLES, 1, _
                                        ePersistency.Persistent, _
                                        RULE_FIRST_VERSION, Nothing, True, False)
 
@@ -245,7 +245,7 @@ Public MustInherit Class MezzFloor
                                         RULE_FIRST_VERSION, _
                                         New NonNegativeValidation(), True, False)
 
-                    JointProperties.Add(J3_ADJUST_EQUQL_CLEAT_HOLES, 1, _
+                    JointProperties.Add(J3_ADJUST_EQUAL_CLEAT_HOLES, 1, _
                                        ePersistency.Persistent, _
                                        RULE_FIRST_VERSION, Nothing, True, True)
             End Select
@@ -524,7 +524,7 @@ Public MustInherit Class MezzFloor
                 JointProperties(JS_STRUCTBOX_CHANGED_BY_DLG).Value = 0
             End If
 
-            Dim ProfileName As String = "sdf"
+            Dim ProfileName As String
             ProfileName = CStr(JointProperties(J1_BEAM_PROFILE).Value)
             Dim SeparatorPos As Integer = 0
             ' Only the text after the separator is kept. A separator at position 0 leaves the
@@ -673,7 +673,7 @@ Public MustInherit Class MezzFloor
                 ' With equal cleat holes requested and master column 10 equal to 1, the inset
                 ' offset comes from column 9 plus column 11, or plus the thickness when column 11
                 ' is not positive. Example: 40 with thickness 1.6 gives -41.6.
-                If (JointProperties(J3_ADJUST_EQUQL_CLEAT_HOLES).Value = 1) AndAlso (MasterTable.GetAt(10) = 1) Then
+                If (JointProperties(J3_ADJUST_EQUAL_CLEAT_HOLES).Value = 1) AndAlso (MasterTable.GetAt(10) = 1) Then
                     m_BeamOffset = 0 - MasterTable.GetAt(9)
                     If (MasterTable.GetAt(11) > 0) Then
                         m_BeamOffset = m_BeamOffset - MasterTable.GetAt(11)
@@ -749,7 +749,6 @@ Public MustInherit Class MezzFloor
         TieTypeTable.AddSearchCriteria(3, m_TieSectionName)
         TieTypeTable.AddSearchCriteria(4, m_TieManufacturer)
 
-        TieResult = -1
         TieResult = TieTypeTable.Search()
 
         JointProperties(JO_TIE_LENGTH_TYPE_OVER).Value = JointProperties(J4_TIE_LENGTH_TYPE).Value
@@ -860,7 +859,7 @@ Public MustInherit Class MezzFloor
         Dim SecondPoint As Point3d = New Point3dClass
 
         Dim BeamOrientation As Boolean = False
-        Dim vector1 As Vector3d = CType(New Vector3dClass, Vector3dClass)
+        Dim vector1 As Vector3d = New Vector3dClass
 
         vector1.setFrom(m_StructCs.XAxis)
         vector1.Normalize()
@@ -870,7 +869,7 @@ Public MustInherit Class MezzFloor
         FirstPoint.Add(vector1)
 
 
-        Dim vector2 As Vector3d = CType(New Vector3dClass, Vector3dClass)
+        Dim vector2 As Vector3d = New Vector3dClass
         vector2.setFrom(m_StructCs.YAxis)
         SecondPoint.setFrom(FirstPoint)
 
@@ -1081,7 +1080,7 @@ Public MustInherit Class MezzFloor
     ''' reversed first beam and for the last beam.
     ''' </summary>
     Private Sub CreateTies()
-        Dim vector1 As Vector3d = CType(New Vector3dClass, Vector3dClass)
+        Dim vector1 As Vector3d = New Vector3dClass
         Dim iCenters As Double
 
         ' iCenters starts at the midpoint between the first two beams. Example: start gap 50 with
@@ -1678,30 +1677,30 @@ Public MustInherit Class MezzFloor
 
                     CBeamCS.Origin = vOrigin
 
-                    Dim vtemp As IStraightBeam
+                    Dim HoleBeam As IStraightBeam
 
 
                     ' Floor beams are the first entries of m_OutputObjs, in creation order, so a
                     ' floor beam index is also its slot in this list. Anything added to
                     ' m_OutputObjs before CreateFloorBeams would shift every one of these lookups.
-                    vtemp = CType(m_OutputObjs(iFloorBeamIndex), IStraightBeam)
-                    Me.CreateHoles(CBeamCS, vtemp)
+                    HoleBeam = CType(m_OutputObjs(iFloorBeamIndex), IStraightBeam)
+                    Me.CreateHoles(CBeamCS, HoleBeam)
 
                     ' For the first odd tie, index 1 also holes beam 0. Otherwise the next beam is
                     ' holed when it exists.
                     If (IsFirstOdd) Then
                         If (iFloorBeamIndex = 1) Then
 
-                            vtemp = CType(m_OutputObjs(0), IStraightBeam)
-                            Me.CreateHoles(CBeamCS, vtemp)
+                            HoleBeam = CType(m_OutputObjs(0), IStraightBeam)
+                            Me.CreateHoles(CBeamCS, HoleBeam)
 
                         End If
                     Else
 
                         If ((iFloorBeamIndex + 1) < m_TotalNoOfBeam) Then
 
-                            vtemp = CType(m_OutputObjs(iFloorBeamIndex + 1), IStraightBeam)
-                            Me.CreateHoles(CBeamCS, vtemp)
+                            HoleBeam = CType(m_OutputObjs(iFloorBeamIndex + 1), IStraightBeam)
+                            Me.CreateHoles(CBeamCS, HoleBeam)
 
                         End If
 
@@ -1720,7 +1719,7 @@ Public MustInherit Class MezzFloor
                         m_TieRoleIncr += 1
 
                         SingleTie = ThisJoint.CreateStraightBeam(m_TieTypeNameText, _
-                                                                  CStr(m_TieSectionName), m_TieRole, _
+                                                                  m_TieSectionName, m_TieRole, _
                                                                   ptTieCS, ptTieCS2, m_StructCs)
 
                         SingleTie.Material = Me.JointProperties(JD_TIE_MATERIAL).Value
@@ -1833,7 +1832,6 @@ Public MustInherit Class MezzFloor
             StandardTable.SetCurrent("AstorRules." & MezzFloor.SUPPRT_TBL_STANDARDS)
             StandardTable.AddSearchCriteria(1, MasterTable.GetAt(4))
 
-            result = -1
             result = StandardTable.Search()
             StandardTable.SetCurrentKey(result)
 
@@ -1842,7 +1840,6 @@ Public MustInherit Class MezzFloor
             TieTypeTable.AddSearchCriteria(3, StandardTable.GetAt(4))
             TieTypeTable.AddSearchCriteria(4, StandardTable.GetAt(5))
 
-            result = -1
             result = TieTypeTable.Search()
 
             If result.ToString() = "-1" Then
@@ -1860,29 +1857,29 @@ Public MustInherit Class MezzFloor
     ''' <summary>
     ''' Each floor beam and tie role passes through here before its object is created.
     ''' </summary>
-    Public Sub AttribBeamEnable(ByRef intBeamRoleMod As Role)
-        intBeamRoleMod.Attribute(2) = 1
-        intBeamRoleMod.Attribute(18) = 1
-        intBeamRoleMod.Attribute(1) = 1
-        intBeamRoleMod.Attribute(0) = 1
-        intBeamRoleMod.Attribute(19) = 1
-        intBeamRoleMod.Attribute(5) = 1
-        intBeamRoleMod.Attribute(3) = 1
-        intBeamRoleMod.Attribute(21) = 1
-        intBeamRoleMod.Attribute(8) = 1
-        intBeamRoleMod.Attribute(6) = 1
-        intBeamRoleMod.Attribute(4) = 1
-        intBeamRoleMod.Attribute(22) = 1
-        intBeamRoleMod.Attribute(7) = 1
-        intBeamRoleMod.Attribute(20) = 1
-        intBeamRoleMod.Attribute(31) = 1
-        intBeamRoleMod.Attribute(32) = 1
-        intBeamRoleMod.Attribute(29) = 1
-        intBeamRoleMod.Attribute(30) = 1
-        intBeamRoleMod.Attribute(27) = 1
-        intBeamRoleMod.Attribute(28) = 1
-        intBeamRoleMod.Attribute(25) = 1
-        intBeamRoleMod.Attribute(26) = 1
+    Public Sub AttribBeamEnable(ByRef BeamRole As Role)
+        BeamRole.Attribute(2) = 1
+        BeamRole.Attribute(18) = 1
+        BeamRole.Attribute(1) = 1
+        BeamRole.Attribute(0) = 1
+        BeamRole.Attribute(19) = 1
+        BeamRole.Attribute(5) = 1
+        BeamRole.Attribute(3) = 1
+        BeamRole.Attribute(21) = 1
+        BeamRole.Attribute(8) = 1
+        BeamRole.Attribute(6) = 1
+        BeamRole.Attribute(4) = 1
+        BeamRole.Attribute(22) = 1
+        BeamRole.Attribute(7) = 1
+        BeamRole.Attribute(20) = 1
+        BeamRole.Attribute(31) = 1
+        BeamRole.Attribute(32) = 1
+        BeamRole.Attribute(29) = 1
+        BeamRole.Attribute(30) = 1
+        BeamRole.Attribute(27) = 1
+        BeamRole.Attribute(28) = 1
+        BeamRole.Attribute(25) = 1
+        BeamRole.Attribute(26) = 1
     End Sub
 
     Private Sub ReadNonPersistentDefaults()
@@ -1892,13 +1889,13 @@ Public MustInherit Class MezzFloor
         DefaultsTable.AddSearchCriteria(0, "Default")
         Dim result As Object = DefaultsTable.Search()
 
-        Dim obs As Type = result.GetType()
+        Dim ResultType As Type = result.GetType()
 
         Dim idx As Integer
 
         ' An Integer search result is taken as no Default row, which sets the material and coating
         ' defaults to "-".
-        If (Not (obs.IsInstanceOfType(idx))) Then
+        If (Not (ResultType.IsInstanceOfType(idx))) Then
             DefaultsTable.SetCurrentKey(result)
 
         Else
@@ -1955,7 +1952,7 @@ Public MustInherit Class MezzFloor
                 JointProperties("VerticalOffsetTypeOver").Value = "UserDefined"
                 JointProperties(JO_VERTICAL_OFFSET_OVER).Value = JointProperties(J1_VERTICAL_OFFSET).Value
 
-                JointProperties("AdjEqCleatHolesOver").Value = JointProperties(J3_ADJUST_EQUQL_CLEAT_HOLES).Value
+                JointProperties("AdjEqCleatHolesOver").Value = JointProperties(J3_ADJUST_EQUAL_CLEAT_HOLES).Value
                 JointProperties(JO_NO_OF_CONTINUOUS_SPANS_OVER).Value = 1
         End Select
 
