@@ -98,15 +98,15 @@ Public Class Floor
 
         'Set up the combo box for the standard type.
         'combo will have UK type beams only
-        Dim cls As ASRepository.IDatabase
+        Dim db As ASRepository.IDatabase
         Dim strSQL As String
 
-        cls = ASRepository.DatabaseFactory.CreateDatabase
+        db = ASRepository.DatabaseFactory.CreateDatabase
         Me.FloorConn = ASBaseLibrary.RulesDbAccess.Connection
 
         strSQL = "Select distinct TypeNameText from UK_SPT_MezzanineFloor"
 
-        Me.FloorClsAdapt = cls.CreateDataAdapter(strSQL, Me.FloorConn)
+        Me.FloorClsAdapt = db.CreateDataAdapter(strSQL, Me.FloorConn)
         ' The dataset is cleared before Fill so names from an earlier rule are not listed twice.
         Me.FloorDS.Clear()
         Me.FloorClsAdapt.Fill(Me.FloorDS)
@@ -128,16 +128,16 @@ Public Class Floor
         rows.Clear()
         FloorClsAdapt.Dispose()
 
-        Dim cls1 As New DSCODBCCOMLib.OdbcTableClass
+        Dim UKMezzTable As New DSCODBCCOMLib.OdbcTableClass
 
-        cls1.SetCurrent(ASBaseLibrary.GeneralHelpers.AddAstorRulesDSNToTableName("UK_SPT_MezzanineFloor"))
-        cls1.AddSearchCriteria(0, Me.m_ThisRule("BeamProfile").Value)
+        UKMezzTable.SetCurrent(ASBaseLibrary.GeneralHelpers.AddAstorRulesDSNToTableName("UK_SPT_MezzanineFloor"))
+        UKMezzTable.AddSearchCriteria(0, Me.m_ThisRule("BeamProfile").Value)
 
-        Dim arg As Object = cls1.Search()
+        Dim UKMezzKey As Object = UKMezzTable.Search()
 
         ' Search returns -1 when no row matches the stored profile. The section is still shown,
         ' but with no class, and the error marks it.
-        If (arg.ToString = "-1") Then
+        If (UKMezzKey.ToString = "-1") Then
 
           Me.BeamProfileList.CurrentSection = CType(Me.m_ThisRule("BeamProfile").Value, String)
 
@@ -146,10 +146,10 @@ Public Class Floor
 
         Else
 
-          cls1.SetCurrentKey(arg)
+          UKMezzTable.SetCurrentKey(UKMezzKey)
 
           ' Column 2 of the matched row holds the class for the stored section.
-          Me.BeamProfileList.CurrentClass = CType(cls1.GetAt(2), String)
+          Me.BeamProfileList.CurrentClass = CType(UKMezzTable.GetAt(2), String)
           Me.BeamProfileList.CurrentSection = CStr(Me.m_ThisRule("BeamProfile").Value)
 
         End If
@@ -401,14 +401,14 @@ Public Class Floor
   Private Sub UpdateDisplayChange()
     Try
       Dim pTable As New DSCODBCCOMLib.OdbcTableClass
-      Dim arg As Object
+      Dim UKMezzKey As Object
 
       ' This uses a fixed AstorRules prefix instead of AddAstorRulesDSNToTableName as in loading.
       pTable.SetCurrent("AstorRules.UK_SPT_MezzanineFloor")
       pTable.AddSearchCriteria(0, Me.m_ThisRule("BeamProfile").Value)
-      arg = pTable.Search()
+      UKMezzKey = pTable.Search()
 
-      If (arg.ToString = "-1") Then
+      If (UKMezzKey.ToString = "-1") Then
         'Invalidate the BeamProfileList and set the error property
         Me.InvalidInputIndicator.SetError(Me.BeamProfileList, ASBaseLibrary.GeneralHelpers.DatabaseUtilities.GetUPSString(ERR_SECTION_NOT_FOUND))
       Else
