@@ -155,20 +155,20 @@ Public Class TieType
 
                 InvalidInputIndicator.SetError(TieTypeList, "")
 
-                Dim UkMezzTable3 As OdbcTable = New OdbcTable()
-                UkMezzTable3.SetCurrent("AstorRules.UK_SPT_MezzFloorStandards_New")
-                UkMezzTable3.AddSearchCriteria(1, UKMezzTable.GetAt(4))
-                Dim keyMezz3 As Object = UkMezzTable3.Search()
+                Dim UKMezzStandardsTable As OdbcTable = New OdbcTable()
+                UKMezzStandardsTable.SetCurrent("AstorRules.UK_SPT_MezzFloorStandards_New")
+                UKMezzStandardsTable.AddSearchCriteria(1, UKMezzTable.GetAt(4))
+                Dim UKMezzStandardsKey As Object = UKMezzStandardsTable.Search()
 
-                If (keyMezz3 > 0) Then
-                    UkMezzTable3.SetCurrentKey(keyMezz3)
+                If (UKMezzStandardsKey > 0) Then
+                    UKMezzStandardsTable.SetCurrentKey(UKMezzStandardsKey)
                     ' Odd tie settings apply only when an odd tie exists or the first beam
                     ' orientation is nonzero.
                     If (m_ThisRule.Item("OddTieExists").Value <> 0 Or m_ThisRule.Item("FirstBeamOrientation").Value <> 0) Then
                         OddTiePositionList.Enabled = True
                         ' TopHoles is not allowed when the standard's column 9 is false. The error
                         ' is only recorded here and shown at the end by setErrorOddTiePosition.
-                        If (m_ThisRule.Item("OddTiePosition").Value = "TopHoles" AndAlso UkMezzTable3.GetAt(9) = False) Then
+                        If (m_ThisRule.Item("OddTiePosition").Value = "TopHoles" AndAlso UKMezzStandardsTable.GetAt(9) = False) Then
                             m_ErrNoForTiePosition = ERR_TOPHOLES_NOTVALID
                         End If
                         ' Offset and placement only matter for the Offset and Staggered positions.
@@ -189,15 +189,15 @@ Public Class TieType
                 CreateTiesCheck.Enabled = True
 
                 If CreateTiesCheck.Value Then
-                    If (keyMezz3 > 0) Then
-                        UkMezzTable3.SetCurrentKey(keyMezz3)
-                        If Not (UkMezzTable3.GetAt(5) = "None") Then
+                    If (UKMezzStandardsKey > 0) Then
+                        UKMezzStandardsTable.SetCurrentKey(UKMezzStandardsKey)
+                        If Not (UKMezzStandardsTable.GetAt(5) = "None") Then
                             ' Offers the generic 'Standard' rods plus those of the floor's own
                             ' standard. Quotes in the standard name are doubled so the SQL string
                             ' stays well formed.
-                            Dim tiessHSCstring As String = "Select * from UK_CMB_AntiSagRodType_Mezz where ManufacturerStd = 'Standard' or ManufacturerStd = '" & Replace(Convert.ToString(UkMezzTable3.GetAt(5)), "'", "''") & "'"
+                            Dim strSQL As String = "Select * from UK_CMB_AntiSagRodType_Mezz where ManufacturerStd = 'Standard' or ManufacturerStd = '" & Replace(Convert.ToString(UKMezzStandardsTable.GetAt(5)), "'", "''") & "'"
                             Dim db As IDatabase = DatabaseFactory.CreateDatabase()
-                            TiesAdapt = db.CreateDataAdapter(tiessHSCstring, TiesConn)
+                            TiesAdapt = db.CreateDataAdapter(strSQL, TiesConn)
                             ' Cleared before Fill so rows from an earlier refresh do not pile up
                             ' in the table behind TieTypeList.
                             TiesDS.Clear()
@@ -211,8 +211,8 @@ Public Class TieType
 
                             Try
                                 TieTypeList.SelectedValue = m_ThisRule.Item("TieType").Value
-                            Catch error_ As System.Exception
-                                InvalidInputIndicator.SetError(TieTypeList, error_.Message)
+                            Catch ex As System.Exception
+                                InvalidInputIndicator.SetError(TieTypeList, ex.Message)
                             End Try
 
 
