@@ -24,7 +24,7 @@ Public Class Parameters
     ''' Holds -1 when there is no error, otherwise the message id that setErrorAdjustEqCleatHoles
     ''' looks up with GetUPSString. UpdateDisplay resets it on every pass.
     ''' </summary>
-    Private m_ErrAdjusEqCleatHoles As Integer = -1
+    Private m_ErrAdjustEqCleatHoles As Integer = -1
 
 
     ''' <summary>
@@ -158,7 +158,7 @@ Public Class Parameters
             ' Enable/Disable the Adjust Equispace Cleat Holes check box
             '
             '
-            m_ErrAdjusEqCleatHoles = -1
+            m_ErrAdjustEqCleatHoles = -1
             ' The adjust-cleat-holes option applies only to inset floors. For other types the box
             ' is hidden and its stored value is left untouched.
             If m_ThisRule.FloorType = eMezzanineFloorTypes.kMezzInset Then
@@ -170,7 +170,7 @@ Public Class Parameters
                     ' is kept and flagged rather than cleared, so the user sees why.
                     AdjEqCleatHolesCheck.Enabled = False
                     If m_ThisRule.Item("AdjEqCleatHoles").Value <> 0 Then
-                        m_ErrAdjusEqCleatHoles = ERR_ADJUST_EQ_CLEAT_HOLES
+                        m_ErrAdjustEqCleatHoles = ERR_ADJUST_EQ_CLEAT_HOLES
                     End If
                 End If
 
@@ -328,10 +328,10 @@ Public Class Parameters
 
         ' -1 clears the indicator. Any other value is shown as the text looked up for that message
         ' id.
-        If m_ErrAdjusEqCleatHoles = -1 Then
+        If m_ErrAdjustEqCleatHoles = -1 Then
             InvalidInputIndicator.SetError(AdjEqCleatHolesCheck, "")
         Else
-            InvalidInputIndicator.SetError(AdjEqCleatHolesCheck, GeneralHelpers.DatabaseUtilities.GetUPSString(m_ErrAdjusEqCleatHoles))
+            InvalidInputIndicator.SetError(AdjEqCleatHolesCheck, GeneralHelpers.DatabaseUtilities.GetUPSString(m_ErrAdjustEqCleatHoles))
         End If
     End Sub
 
